@@ -1,0 +1,55 @@
+Public Class NewDataTable
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
+    Public Sub New(ByVal request As IFormTable)
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+    End Sub
+
+    Public request As IFormTable = New IFormTable
+    Public response As IFormTable = New IFormTable
+
+    Private Sub txtTableName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtTableName.TextChanged
+        ' Any character, including a space, enables OK; only an empty name disables it.
+        If txtTableName.Text.Length < 1 Then
+            btnAccept.Enabled = False
+        Else
+            btnAccept.Enabled = True
+        End If
+    End Sub
+End Class
+Public Class IFormTable
+    Private _databaseName As String
+    ''' <summary>
+    ''' Declared without a type, so this is Object; a value is converted to String when stored in
+    ''' the field.
+    ''' </summary>
+    Public Property databaseName()
+        Get
+            Return _databaseName
+        End Get
+        Set(ByVal Value)
+            _databaseName = Value
+        End Set
+    End Property
+    Private _tableName As String
+    Public Property tableName()
+        Get
+            Return _tableName
+        End Get
+        Set(ByVal Value)
+            _tableName = Value
+        End Set
+    End Property
+
+End Class
