@@ -776,8 +776,8 @@ Partial Public Class MainForm
         ' Execute the SQL Command
         activeDataset = CType(ExecuteSql(richCommand.Text), DataSet)
 
-        ' Show the data returned from the SQL command
-        If Not activeDataset Is Nothing Then
+        ' Show the data returned from the SQL command; a statement that returns no rows shows none
+        If Not activeDataset Is Nothing AndAlso activeDataset.Tables.Count > 0 Then
             ShowData(activeDataset, "Query results")
         End If
     End Sub
