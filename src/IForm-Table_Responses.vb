@@ -27,6 +27,27 @@ Public Class NewDataTable
             btnAccept.Enabled = True
         End If
     End Sub
+
+    Private Sub btnAddField_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddField.Click
+        ' One row under the five columns: name, type, length, precision, nulls
+        listFields.Items.Add(New ListViewItem(New String() {txtFieldName.Text, cboFieldType.Text, _
+            txtFieldLength.Text, txtPrecision.Text, cboAllowNulls.Text}))
+    End Sub
+
+    Private Sub btnDelField_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelField.Click
+        While listFields.SelectedItems.Count > 0
+            listFields.SelectedItems(0).Remove()
+        End While
+    End Sub
+
+    Private Sub btnAccept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAccept.Click
+        response.tableName = txtTableName.Text
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+    End Sub
+
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+    End Sub
 End Class
 Public Class IFormTable
     Private _databaseName As String

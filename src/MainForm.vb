@@ -690,7 +690,41 @@ Partial Public Class MainForm
         If r = Windows.Forms.DialogResult.Cancel Then Return
         If locForm2.tableName = Nothing Then Return
 
+        ' Each row of listFields becomes a column definition
+        Dim columns As String = ""
+        Dim field As ListViewItem
+        For Each field In f.listFields.Items
+            If columns <> "" Then columns &= ", "
+            columns &= ColumnDefinition(field)
+        Next
+
+        Dim sqlCommand As String = String.Format("CREATE TABLE [{0}] ({1})", CStr(locForm2.tableName).Replace("]", "]]"), columns)
+        If ExecuteSql(sqlCommand) Is Nothing Then Return
+
+        ' Load the database node again, so it shows the new table with its fields
+        Dim databaseNode As TreeNode = treeServers.SelectedNode
+        While CStr(databaseNode.Tag) <> "Database"
+            databaseNode = databaseNode.Parent
+        End While
+        Me.GetDatabaseComponents(databaseNode)
     End Sub
+
+    ''' <summary>
+    ''' A row of NewDataTable's listFields (name, type, length, precision, nulls) as a column
+    ''' definition: the length follows the character and binary types, length and precision follow
+    ''' decimal and numeric, and only "False" under Nulls makes the column NOT NULL.
+    ''' </summary>
+    Shared Function ColumnDefinition(ByVal field As ListViewItem) As String
+        Dim fieldType As String = field.SubItems(1).Text
+        Select Case fieldType.ToLower()
+            Case "char", "varchar", "nchar", "nvarchar", "binary", "varbinary"
+                fieldType &= "(" & field.SubItems(2).Text & ")"
+            Case "decimal", "numeric"
+                fieldType &= "(" & field.SubItems(2).Text & ", " & field.SubItems(3).Text & ")"
+        End Select
+        Return String.Format("[{0}] {1} {2}", field.Text.Replace("]", "]]"), fieldType, _
+            IIf(field.SubItems(4).Text = "False", "NOT NULL", "NULL"))
+    End Function
 
 #End Region
 
