@@ -392,7 +392,7 @@ Partial Public Class MainForm
                 Me.btnDataBrowse.Enabled = False
             Case "Function"
                 Me.btnDataNew.Enabled = False
-                Me.btnDataEdit.Enabled = False
+                Me.btnDataEdit.Enabled = True
                 Me.btnDataProperties.Enabled = False
                 Me.btnDataBrowse.Enabled = False
 
@@ -737,8 +737,8 @@ Partial Public Class MainForm
         ' Fetching the Sql Server from the delivered server name
         Dim objSqlServer As SQLDMO.SQLServer = objSqlApplication.SQLServers.Item(serverName)
 
-        ' Below are some properties of the sqlserver application object
-        Me.ShowProperties(objSqlServer, serverName)
+        ' The caller shows the properties of the sqlserver application object
+        Return objSqlServer
     End Function
 #End Region
 
@@ -751,8 +751,8 @@ Partial Public Class MainForm
         ' Fetching the database from SqlServer
         Dim objSqlDatabase As SQLDMO.Database2 = objSqlServer.Databases.Item(databaseName)
 
-        ' Below are some properties of the database object
-        Me.ShowProperties(objSqlDatabase, databaseName)
+        ' The caller shows the properties of the database object
+        Return objSqlDatabase
     End Function
 #End Region
 
@@ -937,7 +937,7 @@ Partial Public Class MainForm
             Case "Table"
             Case "View"
             Case "StoredProcedure" : Me.ShowProcedure(nodeText, "Stored Procedure: " & nodeText)
-            Case "Function"
+            Case "Function" : Me.ShowFunction(nodeText, "Function: " & nodeText)
 
         End Select
     End Sub

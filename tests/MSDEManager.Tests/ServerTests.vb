@@ -96,4 +96,37 @@ Public Class ServerTests
                End Sub)
     End Sub
 
+    <Fact>
+    Public Sub EditOnFunctionShowsItsText()
+        Dim database As String = Ui.NewDatabaseName()
+        Ui.Run(Sub(ui)
+                   ui.SelectNode(Ui.ServerName, database)
+                   ui.Command().Text = "CREATE FUNCTION f2() RETURNS int AS BEGIN RETURN 2 END"
+                   ui.Click("btnExecute")
+               End Sub)
+        Ui.Run(Sub(ui)
+                   ui.SelectNode(Ui.ServerName, database, "Functions", "f2")
+                   ui.Click("btnDataEdit")
+                   Dim window As Form = ui.Form.MdiChildren.Single()
+                   Assert.Equal("Function: f2", window.Text)
+                   Assert.Equal("CREATE FUNCTION f2() RETURNS int AS BEGIN RETURN 2 END", Ui.Find(Of RichTextBox)(window, "richProcedure").Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PropertiesOpenOneWindowShowingTheObject()
+        Dim database As String = Ui.NewDatabaseName()
+        Ui.Run(Sub(ui)
+                   For Each path As String() In {New String() {Ui.ServerName}, New String() {Ui.ServerName, database}}
+                       ui.SelectNode(path)
+                       ui.Click("btnDataProperties")
+                       Dim window As Form = ui.Form.MdiChildren.Single()
+                       Assert.Equal(path.Last(), window.Text)
+                       Dim shown As Object = Ui.Find(Of PropertyGrid)(window, "PropertyGrid1").SelectedObject
+                       Assert.Equal(path.Last(), CallByName(shown, "Name", CallType.Get))
+                       window.Close()
+                   Next
+               End Sub)
+    End Sub
+
 End Class
