@@ -810,7 +810,7 @@ Partial Public Class MainForm
         ' Execute the SQL Command
         activeDataset = CType(ExecuteSql(richCommand.Text), DataSet)
 
-        ' Show the data returned from the SQL command; a statement that returns no rows shows none
+        ' Show the data returned from the SQL command; a statement that returns no result set shows none
         If Not activeDataset Is Nothing AndAlso activeDataset.Tables.Count > 0 Then
             ShowData(activeDataset, "Query results")
         End If

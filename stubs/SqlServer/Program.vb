@@ -137,7 +137,7 @@ Module Program
     ''' Carries out the T-SQL that SQLite reads otherwise and returns Nothing, or returns the
     ''' statement for SQLite: TOP n becomes LIMIT n.
     ''' </summary>
-    Friend Function Translate(ByVal database As SqliteConnection, ByVal sql As String) As String
+    Private Function Translate(ByVal database As SqliteConnection, ByVal sql As String) As String
         Dim match As Match = Regex.Match(sql, "^\s*CREATE\s+DATABASE\s+\[?(.+?)\]?\s*;?\s*$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
         If match.Success Then
             Dim name As String = match.Groups(1).Value.Replace("]]", "]")
