@@ -24,7 +24,7 @@ Public Class SQLServer
         If connection IsNot Nothing Then connection.Close()
     End Sub
 
-    Friend Function ConnectionString(ByVal databaseName As String) As String
+    Private Function ConnectionString(ByVal databaseName As String) As String
         Return String.Format("Data Source={0};Initial Catalog={1};Integrated Security={2};Connect Timeout={3}", _
             Name, databaseName, LoginSecure, LoginTimeout)
     End Function

@@ -61,7 +61,7 @@ Public Class DataTests
     Public Sub ServerRules()
         ' Each result set of a batch comes back as a table, numbers and NULL kept.
         Dim result As New DataSet
-        Using adapter As New SqlDataAdapter("SELECT 1 AS a, 2.5 AS b, NULL AS c; SELECT 'x' AS d", "Data Source=" & Ui.ServerName & ";Initial Catalog=master;Integrated Security=SSPI")
+        Using adapter As New SqlDataAdapter("SELECT 1 AS a, 2.5 AS b, NULL AS c; SELECT 'x' AS d", Ui.ConnectionString("master"))
             adapter.Fill(result)
         End Using
         Assert.Equal(2, result.Tables.Count)

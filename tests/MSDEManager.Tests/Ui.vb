@@ -113,9 +113,13 @@ Public Class Ui
         End Get
     End Property
 
+    Public Shared Function ConnectionString(ByVal database As String) As String
+        Return "Data Source=" & ServerName & ";Initial Catalog=" & database & ";Integrated Security=SSPI"
+    End Function
+
     Public Shared Function Sql(ByVal database As String, ByVal statement As String) As DataTable
         Dim result As New DataTable
-        Using adapter As New SqlDataAdapter(statement, "Data Source=" & ServerName & ";Initial Catalog=" & database & ";Integrated Security=SSPI")
+        Using adapter As New SqlDataAdapter(statement, ConnectionString(database))
             adapter.Fill(result)
         End Using
         Return result
