@@ -14,6 +14,7 @@ Public Class NewDataTable
         'This call is required by the Windows Form Designer.
         InitializeComponent()
 
+        Me.request = request
     End Sub
 
     Public request As IFormTable = New IFormTable

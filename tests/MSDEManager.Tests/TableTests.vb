@@ -6,7 +6,9 @@ Public Class TableTests
         Dim database As String = Ui.NewDatabaseName()
         Ui.Run(Sub(ui)
                    ui.SelectNode(Ui.ServerName, database, "Tables")
+                   Dim requested As Object = Nothing
                    ui.Answer(Sub(dialog)
+                                 requested = CType(dialog, MSDEManager.NewDataTable).request.databaseName
                                  Ui.Find(Of TextBox)(dialog, "txtTableName").Text = "people"
                                  For Each field As String() In {New String() {"id", "int", "False"}, New String() {"name", "varchar", "True"}}
                                      Ui.Find(Of TextBox)(dialog, "txtFieldName").Text = field(0)
@@ -23,6 +25,7 @@ Public Class TableTests
                                  Ui.ClickButton(dialog, "Ok")
                              End Sub)
                    ui.Click("btnDataNew")
+                   Assert.Equal(database, requested)
                    Dim table As TreeNode = ui.SelectNode(Ui.ServerName, database, "Tables", "people")
                    Assert.Equal({"id", "name"}, table.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Text))
 
