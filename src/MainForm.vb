@@ -426,7 +426,7 @@ Partial Public Class MainForm
         ' Stores the active Server or Database to operate on
         Select Case selectedNodeTag
             Case "Server" : Me.SetActiveServer(selectedNodeText)
-            Case "Database" : Me.SetActiveDatabase(selectedNodeText)
+            Case "Database" : Me.SetActiveServer(selectedNode.Parent.Text) : Me.SetActiveDatabase(selectedNodeText)
             Case "Diagram"
             Case "Table"
             Case "View"
