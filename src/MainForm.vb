@@ -637,6 +637,7 @@ Partial Public Class MainForm
             Me.Cursor = Cursors.Default
             Return
         End Try
+        objSqlServer.DisConnect()
 
 
         Dim databaseNode As New TreeNode
@@ -986,6 +987,8 @@ Partial Public Class MainForm
 
         ' Restore the last command into the richTextBox
         richCommand.Text = oldSettings.LastCommand
+        ' The restored text is the baseline, so an unedited command counts as unmodified.
+        newSettings.LastCommand = richCommand.Text
 
         ' 0 is FormWindowState.Normal. Location holds "Top,Left,Width,Height" as written by
         ' SaveSettings, so "100,200,800,600" gives Top 100, Left 200, Width 800, Height 600. Fewer
