@@ -16,13 +16,7 @@ Public Class CommandTests
 
     <Fact>
     Public Sub StartWithoutServersShowsPlaceholder()
-        Dim servers As String = Environment.GetEnvironmentVariable("SQLDMO_SERVERS")
-        Environment.SetEnvironmentVariable("SQLDMO_SERVERS", "")
-        Try
-            Ui.Run(Sub(ui) Assert.Equal("<No available SQL Servers>", ui.Tree().Nodes(0).Nodes(0).Text))
-        Finally
-            Environment.SetEnvironmentVariable("SQLDMO_SERVERS", servers)
-        End Try
+        Ui.Run(Sub(ui) Assert.Equal("<No available SQL Servers>", ui.Tree().Nodes(0).Nodes(0).Text), servers:="")
     End Sub
 
     <Fact>

@@ -43,22 +43,16 @@ Public Class DataTests
                End Sub)
 
         ' Selected again after another server, a database runs commands on its own server.
-        Dim servers As String = Environment.GetEnvironmentVariable("SQLDMO_SERVERS")
-        Environment.SetEnvironmentVariable("SQLDMO_SERVERS", servers & ";localhost,1")
-        Try
-            Ui.Run(Sub(ui)
-                       Dim databaseNode As TreeNode = ui.SelectNode(Ui.ServerName, database)
-                       Dim noServer As Func(Of String) = AnswerMessage(ui)
-                       ui.SelectNode("localhost,1")
-                       Assert.StartsWith("Sql Error: ", noServer())
-                       ui.Tree().SelectedNode = databaseNode
-                       ui.Command().Text = "SELECT a FROM t"
-                       ui.Click("btnExecute")
-                       Assert.Equal("Query results", ui.Form.MdiChildren.Single().Text)
-                   End Sub)
-        Finally
-            Environment.SetEnvironmentVariable("SQLDMO_SERVERS", servers)
-        End Try
+        Ui.Run(Sub(ui)
+                   Dim databaseNode As TreeNode = ui.SelectNode(Ui.ServerName, database)
+                   Dim noServer As Func(Of String) = AnswerMessage(ui)
+                   ui.SelectNode("localhost,1")
+                   Assert.StartsWith("Sql Error: ", noServer())
+                   ui.Tree().SelectedNode = databaseNode
+                   ui.Command().Text = "SELECT a FROM t"
+                   ui.Click("btnExecute")
+                   Assert.Equal("Query results", ui.Form.MdiChildren.Single().Text)
+               End Sub, servers:=Ui.ServerName & ";localhost,1")
     End Sub
 
     <Fact>

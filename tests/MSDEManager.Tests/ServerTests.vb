@@ -14,23 +14,17 @@ Public Class ServerTests
 
     <Fact>
     Public Sub UnreachableServerShowsSqlError()
-        Dim servers As String = Environment.GetEnvironmentVariable("SQLDMO_SERVERS")
-        Environment.SetEnvironmentVariable("SQLDMO_SERVERS", "localhost,1")
-        Try
-            Ui.Run(Sub(ui)
-                       Dim caption As String = Nothing
-                       ui.Answer(Sub(dialog)
-                                     caption = dialog.Text
-                                     Ui.ClickButton(dialog, "OK")
-                                 End Sub)
-                       Dim server As TreeNode = ui.SelectNode("localhost,1")
-                       Assert.Equal("Sql Error", caption)
-                       Assert.Equal("Could not connect to server", Ui.Find(Of StatusBar)(ui.Form, "StatusBar").Panels(0).Text)
-                       Assert.Equal(0, server.Nodes.Count)
-                   End Sub)
-        Finally
-            Environment.SetEnvironmentVariable("SQLDMO_SERVERS", servers)
-        End Try
+        Ui.Run(Sub(ui)
+                   Dim caption As String = Nothing
+                   ui.Answer(Sub(dialog)
+                                 caption = dialog.Text
+                                 Ui.ClickButton(dialog, "OK")
+                             End Sub)
+                   Dim server As TreeNode = ui.SelectNode("localhost,1")
+                   Assert.Equal("Sql Error", caption)
+                   Assert.Equal("Could not connect to server", Ui.Find(Of StatusBar)(ui.Form, "StatusBar").Panels(0).Text)
+                   Assert.Equal(0, server.Nodes.Count)
+               End Sub, servers:="localhost,1")
     End Sub
 
     <Fact>

@@ -12,8 +12,11 @@ Public Class Ui
 
     Public Shared ReadOnly ConfigFile As String = Application.StartupPath & "\application.config"
 
-    Public Shared Sub Run(ByVal test As Action(Of Ui), Optional ByVal keepConfig As Boolean = False)
+    ''' <summary>servers, when given, stands for SQLDMO_SERVERS during this run only.</summary>
+    Public Shared Sub Run(ByVal test As Action(Of Ui), Optional ByVal keepConfig As Boolean = False, Optional ByVal servers As String = Nothing)
         If Not keepConfig Then File.Delete(ConfigFile)
+        Dim listed As String = Environment.GetEnvironmentVariable("SQLDMO_SERVERS")
+        If servers IsNot Nothing Then Environment.SetEnvironmentVariable("SQLDMO_SERVERS", servers)
         Dim failure As Exception = Nothing
         Dim thread As New Threading.Thread( _
             Sub()
@@ -35,6 +38,7 @@ Public Class Ui
         thread.SetApartmentState(Threading.ApartmentState.STA)
         thread.Start()
         thread.Join()
+        Environment.SetEnvironmentVariable("SQLDMO_SERVERS", listed)
         If failure IsNot Nothing Then Throw New Exception(failure.ToString(), failure)
     End Sub
 
