@@ -50,7 +50,7 @@ Partial Public Class MainForm
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container
-        Dim serversNode As New System.Windows.Forms.TreeNode("SQL Servers", 7, 7)
+        Dim serversNode As New System.Windows.Forms.TreeNode("SQL Servers", ICON_Server, ICON_Server)
         Me.treeServers = New System.Windows.Forms.TreeView
         Me.dataImages = New System.Windows.Forms.ImageList(Me.components)
         Me.StatusBar = New System.Windows.Forms.StatusBar

@@ -101,7 +101,7 @@ Partial Public Class MainForm
         Dim connected As Boolean
         Dim threadServerName As String = node.Text
         objSqlServer.LoginSecure = True
-        objSqlServer.LoginTimeout = Me.ICON_StoredProcedures
+        objSqlServer.LoginTimeout = 10
 
         Try
             ' The DMO connection lasts only while the databases are listed. The tree keeps just
@@ -171,7 +171,7 @@ Partial Public Class MainForm
         Dim threadServerName As String = node.Parent.Text
         Dim threadDatabaseName As String = node.Text
         objSqlServer.LoginSecure = True
-        objSqlServer.LoginTimeout = Me.ICON_StoredProcedures
+        objSqlServer.LoginTimeout = 10
 
         Try
             objSqlServer.Connect(threadServerName)
@@ -606,7 +606,7 @@ Partial Public Class MainForm
         Dim connected As Boolean
         Dim threadServerName As String = activeServerName
         objSqlServer.LoginSecure = True
-        objSqlServer.LoginTimeout = Me.ICON_StoredProcedures
+        objSqlServer.LoginTimeout = 10
 
         Try
             objSqlServer.Connect(threadServerName)
@@ -990,10 +990,10 @@ Partial Public Class MainForm
         ' The restored text is the baseline, so an unedited command counts as unmodified.
         newSettings.LastCommand = richCommand.Text
 
-        ' 0 is FormWindowState.Normal. Location holds "Top,Left,Width,Height" as written by
+        ' Location holds "Top,Left,Width,Height" as written by
         ' SaveSettings, so "100,200,800,600" gives Top 100, Left 200, Width 800, Height 600. Fewer
         ' than four parts, or a value outside the Short range, raises an exception here.
-        If oldSettings.WindowState = 0 Then
+        If oldSettings.WindowState = FormWindowState.Normal Then
             ' Restore the previous location of the window
             Dim locationArray() As String = oldSettings.Location.Split(New Char() {","c})
             Me.Top = CShort(locationArray(0))
@@ -1011,7 +1011,7 @@ Partial Public Class MainForm
     Private Sub SaveSettings()
         ' Bounds are captured only in the Normal state, so a maximized or minimized window never
         ' overwrites the stored normal position.
-        If Me.WindowState = 0 Then
+        If Me.WindowState = FormWindowState.Normal Then
             newSettings.Location = String.Format("{0},{1},{2},{3}", Me.Top, Me.Left, Me.Width, Me.Height)
         End If
 
