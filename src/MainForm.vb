@@ -99,14 +99,14 @@ Partial Public Class MainForm
         ' Connect to the choosen server 
         Dim objSqlServer As New SQLDMO.SQLServer2
         Dim connected As Boolean
-        Dim threadServerName As String = node.Text
+        Dim serverName As String = node.Text
         objSqlServer.LoginSecure = True
         objSqlServer.LoginTimeout = 10
 
         Try
             ' The DMO connection lasts only while the databases are listed. The tree keeps just
             ' the names, and every later operation connects afresh.
-            objSqlServer.Connect(threadServerName)
+            objSqlServer.Connect(serverName)
             connected = True
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Sql Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -122,7 +122,7 @@ Partial Public Class MainForm
         End If
 
         ' Set the new active SqlServer
-        Me.SetActiveServer(threadServerName)
+        Me.SetActiveServer(serverName)
 
         ' Retrieve a list of Databases of the choosen server
         Dim objDatabase As SQLDMO.Database
@@ -168,13 +168,13 @@ Partial Public Class MainForm
         Dim connected As Boolean
         ' A Database node's parent is its Server node, so the parent's text is the server name to
         ' connect to.
-        Dim threadServerName As String = node.Parent.Text
-        Dim threadDatabaseName As String = node.Text
+        Dim serverName As String = node.Parent.Text
+        Dim databaseName As String = node.Text
         objSqlServer.LoginSecure = True
         objSqlServer.LoginTimeout = 10
 
         Try
-            objSqlServer.Connect(threadServerName)
+            objSqlServer.Connect(serverName)
             connected = True
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Sql Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -189,10 +189,10 @@ Partial Public Class MainForm
         End If
 
         ' Set the new active SqlServer
-        Me.SetActiveServer(threadServerName)
+        Me.SetActiveServer(serverName)
 
         ' Retrieve all database objects and place them into the treeView
-        Dim activeDatabase As SQLDMO.Database2 = objSqlServer.Databases.Item(threadDatabaseName)
+        Dim activeDatabase As SQLDMO.Database2 = objSqlServer.Databases.Item(databaseName)
         Console.WriteLine(activeDatabase.Name)
 
         ' Children are cleared before the categories are rebuilt, so a repeated call cannot
@@ -585,31 +585,31 @@ Partial Public Class MainForm
 #Region " Create database "
 
     Private Sub CreateDatabase()
-        Dim locForm As New IFormData
-        Dim locForm2 As New IFormData
-        locForm.serverName = activeServerName
+        Dim request As New IFormData
+        Dim response As IFormData
+        request.serverName = activeServerName
 
 
-        Dim f As New NewDatabase(locForm)
-        Dim r As System.Windows.Forms.DialogResult = f.ShowDialog(Me)
-        locForm2 = f.response
+        Dim dialog As New NewDatabase(request)
+        Dim result As System.Windows.Forms.DialogResult = dialog.ShowDialog(Me)
+        response = dialog.response
 
         ' A cancel stops here before any connection is made.
-        If r = Windows.Forms.DialogResult.Cancel Then Return
+        If result = Windows.Forms.DialogResult.Cancel Then Return
         ' In Visual Basic, comparing a String with = Nothing is also true for an empty string, so
         ' a blank name stops here as well.
-        If locForm2.databaseName = Nothing Then Return
+        If response.databaseName = Nothing Then Return
         Me.Cursor = Cursors.WaitCursor
 
 
         Dim objSqlServer As New SQLDMO.SQLServer2
         Dim connected As Boolean
-        Dim threadServerName As String = activeServerName
+        Dim serverName As String = activeServerName
         objSqlServer.LoginSecure = True
         objSqlServer.LoginTimeout = 10
 
         Try
-            objSqlServer.Connect(threadServerName)
+            objSqlServer.Connect(serverName)
             connected = True
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Sql Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -625,7 +625,7 @@ Partial Public Class MainForm
 
 
         Dim objDatabase As New SQLDMO.Database
-        objDatabase.Name = locForm2.databaseName
+        objDatabase.Name = response.databaseName
 
         Try
             ' Adding the object to Databases creates the database on the server. A failure, such
@@ -642,7 +642,7 @@ Partial Public Class MainForm
 
         Dim databaseNode As New TreeNode
         With databaseNode
-            .Text = locForm2.databaseName
+            .Text = response.databaseName
             .ImageIndex = Me.ICON_ServerDisconnected
             .SelectedImageIndex = Me.ICON_ServerDisconnected
             .Tag = "Database"
@@ -663,7 +663,7 @@ Partial Public Class MainForm
                     ' list in order only if the existing children are already sorted.
                     index = 0
                     For Each childNode In serverNode.Nodes
-                        If childNode.Text.ToUpper > CStr(locForm2.databaseName).ToUpper Then Exit For
+                        If childNode.Text.ToUpper > CStr(response.databaseName).ToUpper Then Exit For
                         index = index + 1
                     Next
                     serverNode.Nodes.Insert(index, databaseNode)
@@ -680,26 +680,26 @@ Partial Public Class MainForm
 #Region " Create Table "
 
     Private Sub CreateTable()
-        Dim locForm As New IFormTable
-        Dim locForm2 As New IFormTable
-        locForm.databaseName = Me.activeDatabaseName
+        Dim request As New IFormTable
+        Dim response As IFormTable
+        request.databaseName = Me.activeDatabaseName
 
-        Dim f As New NewDataTable(locForm)
-        Dim r As System.Windows.Forms.DialogResult = f.ShowDialog(Me)
-        locForm2 = f.response
+        Dim dialog As New NewDataTable(request)
+        Dim result As System.Windows.Forms.DialogResult = dialog.ShowDialog(Me)
+        response = dialog.response
 
-        If r = Windows.Forms.DialogResult.Cancel Then Return
-        If locForm2.tableName = Nothing Then Return
+        If result = Windows.Forms.DialogResult.Cancel Then Return
+        If response.tableName = Nothing Then Return
 
         ' Each row of listFields becomes a column definition
         Dim columns As String = ""
         Dim field As ListViewItem
-        For Each field In f.listFields.Items
+        For Each field In dialog.listFields.Items
             If columns <> "" Then columns &= ", "
             columns &= ColumnDefinition(field)
         Next
 
-        Dim sqlCommand As String = String.Format("CREATE TABLE [{0}] ({1})", CStr(locForm2.tableName).Replace("]", "]]"), columns)
+        Dim sqlCommand As String = String.Format("CREATE TABLE [{0}] ({1})", CStr(response.tableName).Replace("]", "]]"), columns)
         If ExecuteSql(sqlCommand) Is Nothing Then Return
 
         ' Load the database node again, so it shows the new table with its fields
@@ -895,7 +895,7 @@ Partial Public Class MainForm
         If dlgResult = DialogResult.Cancel Then Return False
         If dlgSaveFile.FileName Is Nothing Then Return False
 
-        contentString = CStr(richCommand.Text)
+        contentString = richCommand.Text
         StringToFile(contentString, dlgSaveFile.FileName)
         ' The baseline moves only after the write. If StringToFile throws, the text stays marked
         ' as modified.
@@ -1032,7 +1032,7 @@ Partial Public Class MainForm
 #Region " Saving and Loading Settings "
 
     Private Sub SerializeObject()
-        Dim ConfigFile As String = Application.StartupPath.ToString & "\application.config"
+        Dim ConfigFile As String = Application.StartupPath & "\application.config"
 
         Dim xmlSerializer As New XmlSerializer(GetType(Settings))
         Dim fileStream As System.IO.FileStream
@@ -1049,7 +1049,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub DeserializeObject()
-        Dim ConfigFile As String = Application.StartupPath.ToString & "\application.config"
+        Dim ConfigFile As String = Application.StartupPath & "\application.config"
 
         ' Check whether previous settings exists
         If Not File.Exists(ConfigFile) Then
