@@ -1,4 +1,4 @@
-''' <summary>Jobs 1, 4, 5, 6 and 14: start, the command editor and the settings.</summary>
+''' <summary>Start, the command editor (New, Open, Save) and the settings.</summary>
 Public Class CommandTests
 
     <Fact>

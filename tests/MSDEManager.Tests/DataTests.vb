@@ -1,4 +1,4 @@
-''' <summary>Jobs 7 and 8 (Execute and Browse), and the stand-in server's rules they rest on.</summary>
+''' <summary>Execute and Browse, and the stand-in server's rules they rest on.</summary>
 Public Class DataTests
 
     Private Shared Function Grid(ByVal window As Form) As DataTable

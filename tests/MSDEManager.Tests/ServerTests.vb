@@ -1,4 +1,4 @@
-''' <summary>Jobs 2, 3, 9 and 11 through the SQL-DMO stand-in and the stand-in server.</summary>
+''' <summary>Servers, databases, procedures, functions and properties, through the stand-ins.</summary>
 Public Class ServerTests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>Job 10: a new table from NewDataTable, and the rule that makes its columns.</summary>
+''' <summary>A new table from NewDataTable, and the rule that makes its columns.</summary>
 Public Class TableTests
 
     <Fact>
